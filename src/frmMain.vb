@@ -48,11 +48,6 @@ Public Class frmMain
 
             '----------------------------------
             '初期処理
-            btnWriteDifSel.Enabled = False
-            btnWriteDifAll.Enabled = False
-            btnDifFmt.Enabled = False
-            mnuPopupDif1.Enabled = False
-            mnuPopupDif2.Enabled = False
 
             WriteTraceLog(cClassName & "-----START-----", Nothing)
 
