@@ -408,6 +408,8 @@ Public Class JobTests
                    f.mnuPopupWeb.PerformClick()
                    Assert.StartsWith("<System Error>" & vbCrLf & "ObdaVex.frmMain.mnuPopupWeb_Click", Assert.Single(Ui.Messages))
                End Sub, allowSystemError:=True)
+        ' The trace log keeps the error with its stack trace.
+        Assert.Matches("ObdaVex\.frmMain\.mnuPopupWeb_Click\r?\n .*Exception: .*\r?\n +at ", File.ReadAllText(Ui.Dir & "Trace.log"))
     End Sub
 
     <Fact>
