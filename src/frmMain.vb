@@ -244,6 +244,7 @@ Public Class frmMain
             End If
 
             ' End below stops the process at once; nothing after it runs.
+            nicMain.Visible = False
             nicMain.Icon = Nothing
 
             WriteTraceLog(cClassName & "-----E N D-----", Nothing)
