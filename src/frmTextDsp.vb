@@ -127,7 +127,7 @@ Public Class frmTextDsp
                     If EnvDatAry(0) = "" And EnvDatAry(2) <> "" And sBinToText.Length > 0 Then
                         ' A trailing CrLf is removed so that it does not add an extra row to the
                         ' highlighted range.
-                        If sBinToText.Substring(sBinToText.Length - 2) = vbCrLf Then
+                        If sBinToText.Length >= 2 AndAlso sBinToText.Substring(sBinToText.Length - 2) = vbCrLf Then
                             sBinToText = sBinToText.Substring(0, sBinToText.Length - 2)
                         End If
 

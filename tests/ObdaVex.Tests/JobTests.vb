@@ -343,7 +343,7 @@ Public Class JobTests
 
     <Fact>
     Public Sub TextViewShowsThePageLinesWithTheCheckedRangeMarked()
-        Dim url = Pages.FileUrl("t.html", Html("T", "one", "two", "three", "four"))
+        Dim url = Pages.FileUrl("t.html", Html("T", "one", "two", "three", "4"))
         Ui.Run(Sub()
                    Dim f = Ui.Start()
                    AddUrl(f, url)
@@ -353,9 +353,16 @@ Public Class JobTests
                    Dim t = Ui.Opened(Of frmTextDsp)()
                    Assert.True(Ui.WaitFor(Function() t.dgvTEXT.Rows.Count = 4))
                    Dim lines = t.dgvTEXT.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("clmTXT").Value)).ToArray()
-                   Assert.Equal({"one", "two", "three", "four"}, lines)
+                   Assert.Equal({"one", "two", "three", "4"}, lines)
                    Dim marked = t.dgvTEXT.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells(0).Style.BackColor = Color.LightSkyBlue).ToArray()
                    Assert.Equal({False, True, True, False}, marked)
+                   ' A range of one character, the last line to the end, is marked too.
+                   f.dgvList.Rows(0).Cells("clmEnv").Value = vbTab & vbTab & "1" & vbTab & vbTab & "4" & vbTab & vbTab & "0"
+                   f.mnuPopupTxt.PerformClick()
+                   t = Ui.Opened(Of frmTextDsp)()
+                   Assert.True(Ui.WaitFor(Function() t.dgvTEXT.Rows.Count = 4))
+                   marked = t.dgvTEXT.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells(0).Style.BackColor = Color.LightSkyBlue).ToArray()
+                   Assert.Equal({False, False, False, True}, marked)
                End Sub)
     End Sub
 
