@@ -186,7 +186,7 @@ Public Class clsFormInfo
         'ファイルストリーム作成
         Try
             '指定フォルダが存在しなければ作成
-            If System.IO.Directory.Exists(FLD_SETTINGS) = False Then
+            If System.IO.Directory.Exists(appdir + FLD_SETTINGS) = False Then
                 System.IO.Directory.CreateDirectory(appdir + FLD_SETTINGS)
             End If
             Dim sw As New StreamWriter(fn, False, Encoding.[Default])
