@@ -33,7 +33,7 @@ Public Class clsCriptDes3
                 Return clsBase64.Base64Encode(b2)
             Else
                 rtn = Encoding.GetEncoding("SHIFT-JIS").GetString(b2)
-                Do While Asc(Mid(rtn, Len(rtn), 1)) = 0
+                Do While Len(rtn) > 0 AndAlso Asc(Mid(rtn, Len(rtn), 1)) = 0
                     rtn = Left(rtn, Len(rtn) - 1)
                 Loop
             End If
