@@ -25,6 +25,10 @@ Public Class frmMain
     ''' Start of the current check interval, in DateTime ticks.
     ''' </summary>
     Private BefTicks As Long
+    ''' <summary>
+    ''' True while periodic checking is on, also while a check has its timer stopped.
+    ''' </summary>
+    Private UpdChecking As Boolean = False
     Private objNonDiff As New NonDiffNet.NonDiffClass()
 
     '--------------------------------------------------------------------
@@ -647,8 +651,8 @@ Public Class frmMain
     End Sub
 
     ''' <summary>
-    ''' Toggles periodic checking. The timer's Enabled state is the only record of whether checking
-    ''' is running.
+    ''' Toggles periodic checking. UpdChecking records whether checking is on, since the timer is
+    ''' off while a check runs.
     ''' </summary>
     Private Sub btnUpdCheck_Click(sender As Object, e As EventArgs) Handles btnUpdCheck.Click
         Dim cClassName As String
@@ -659,7 +663,7 @@ Public Class frmMain
         Dim cnt As Integer
 
         Try
-            If tmrUpdCheck.Enabled = False Then
+            If UpdChecking = False Then
                 '----------------------------------
                 '状態クリア
                 For cnt = 0 To dgvList.Rows.Count - 1
@@ -684,6 +688,7 @@ Public Class frmMain
                 Else
                     BefTicks = Now.Ticks
                 End If
+                UpdChecking = True
                 ' Disabling before enabling restarts the tick period.
                 tmrUpdCheck.Enabled = False
                 tmrUpdCheck.Enabled = True
@@ -694,6 +699,7 @@ Public Class frmMain
                 btnUpdCheck.BackColor = btnWebSave.BackColor
                 btnUpdCheck.Text = "前回WEBページ保存時からの更新チェック (開始)"
                 stsLabel1.Text = ""
+                UpdChecking = False
                 tmrUpdCheck.Enabled = False
 
                 '----------------------------------
@@ -803,9 +809,9 @@ Public Class frmMain
         Finally
             stsProgress.Value = 0
             ' The next interval counts from the end of this check. The timer restarts even after
-            ' an error.
+            ' an error, unless checking was stopped during the check.
             BefTicks = Now.Ticks
-            tmrUpdCheck.Enabled = True
+            tmrUpdCheck.Enabled = UpdChecking
         End Try
     End Sub
 
