@@ -1448,7 +1448,7 @@ Public Class frmMain
                     fstrm.Write(str3)
 
                 Catch cse As Exception
-                    'ignore
+                    Throw
 
                 Finally
                     If Not fstrm Is Nothing Then
@@ -1609,7 +1609,7 @@ Public Class frmMain
                     fstrm.Write(str3)
 
                 Catch cse As Exception
-                    'ignore
+                    Throw
 
                 Finally
                     If Not fstrm Is Nothing Then
