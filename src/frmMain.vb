@@ -65,13 +65,11 @@ Public Class frmMain
             '----------------------------------
             '画面情報取得
             frmInf = New clsFormInfo()
-            ' Values come back in the positions SaveFromSize was given them: left, top, width,
-            ' height.
-            Call frmInf.ReadFromSize(Me.Name, intW, intH, intX, intY, wstat)
-            Me.Left = intW
-            Me.Top = intH
-            Me.Width = intX
-            Me.Height = intY
+            Call frmInf.ReadFromSize(Me.Name, intX, intY, intW, intH, wstat)
+            Me.Left = intX
+            Me.Top = intY
+            Me.Width = intW
+            Me.Height = intH
             WindowState = wstat
 
             dgvList.ReadColWidths()

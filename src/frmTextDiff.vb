@@ -29,9 +29,9 @@ Public Class frmTextDiff
             WriteTraceLog(rType & "-----START-----", Nothing)
             '-----screen size Restore-----
             Dim cls As New clsFormInfo
-            cls.ReadFromSize(Me.Name, top, left, wid, hgt, sts)
-            Me.Left = top
-            Me.Top = left
+            cls.ReadFromSize(Me.Name, left, top, wid, hgt, sts)
+            Me.Left = left
+            Me.Top = top
             Me.Width = wid
             Me.Height = hgt
             Me.WindowState = sts
