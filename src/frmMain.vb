@@ -899,7 +899,7 @@ Public Class frmMain
     ''' </summary>
     Public Sub GetChkWebStr(ByRef strDt2 As String, ByRef strDt3 As String, env As String)
         Dim spl2() As String
-        Dim strTto2, strTto3, strBot2, strEot2 As String
+        Dim strTtl3, strTtl2, strBod3, strBod2 As String
 
         ' Six extra tabs guarantee at least seven fields, so spl2(0) to spl2(6) exist even for a
         ' short or empty condition. The default row condition (tab, tab, "1", four tabs) splits
@@ -910,23 +910,21 @@ Public Class frmMain
         If spl2(0) = "" Then '0:条件適用フラグ 1:更新チェック 2:表示チェック
             ' With the flag empty and neither field 1 nor field 2 set, both texts become "", so
             ' they always compare equal.
-            strTto2 = "" : strTto3 = "" : strBot2 = "" : strEot2 = ""
+            strTtl3 = "" : strTtl2 = "" : strBod3 = "" : strBod2 = ""
 
             If spl2(1) <> "" Then
                 '----------------------------------
                 'タイトル抽出
-                strTto2 = GetTtlText(strDt3) : strTto3 = GetTtlText(strDt2)
+                strTtl3 = GetTtlText(strDt3) : strTtl2 = GetTtlText(strDt2)
             End If
 
             If spl2(2) <> "" Then
                 '----------------------------------
                 'データ設定
                 Dim jEnd, lEnd, k, i As Integer
-                Dim str1 As String
-                Dim strWdt2 As String = ""
-                str1 = ""
+                Dim strDsp3, strDsp2 As String
 
-                strWdt2 = GetDspText(strDt3) : str1 = GetDspText(strDt2)
+                strDsp3 = GetDspText(strDt3) : strDsp2 = GetDspText(strDt2)
 
                 '----------------------------------
                 '開始位置
@@ -935,26 +933,26 @@ Public Class frmMain
                 Dim j As Integer
                 Dim l As Integer = 0
                 j = 0
-                lEnd = strWdt2.Length : jEnd = str1.Length
+                lEnd = strDsp3.Length : jEnd = strDsp2.Length
 
                 ' Start mode "1" starts at the start key itself, so the key is part of the range.
                 ' Mode "2" starts just after the key. A missing key gives the text length, so the
                 ' range is empty.
                 If spl2(3) = "1" Then
-                    l = MyIndexOf(strWdt2, spl2(4), 0, 1, False) : i = l
-                    j = MyIndexOf(str1, spl2(4), 0, 1, False) : k = j
+                    l = MyIndexOf(strDsp3, spl2(4), 0, 1, False) : i = l
+                    j = MyIndexOf(strDsp2, spl2(4), 0, 1, False) : k = j
                     ' Only a key that was found (position inside the text) is stepped back over.
                     ' The text length means "not found" and is left alone.
-                    If l > 0 And l < strWdt2.Length Then
+                    If l > 0 And l < strDsp3.Length Then
                         l = l - spl2(4).Length
                     End If
-                    If j > 0 And j < str1.Length Then
+                    If j > 0 And j < strDsp2.Length Then
                         j = j - spl2(4).Length
                     End If
 
                 ElseIf spl2(3) = "2" Then
-                    l = MyIndexOf(strWdt2, spl2(4), 0, 1, False) : i = l
-                    j = MyIndexOf(str1, spl2(4), 0, 1, False) : k = j
+                    l = MyIndexOf(strDsp3, spl2(4), 0, 1, False) : i = l
+                    j = MyIndexOf(strDsp2, spl2(4), 0, 1, False) : k = j
 
                 Else
                     Dim num As Integer
@@ -962,24 +960,24 @@ Public Class frmMain
                     If num < 0 Then
                         num = 0
                     End If
-                    l = MyIndexOf(strWdt2, vbCrLf, 0, num, False)
-                    j = MyIndexOf(str1, vbCrLf, 0, num, False)
+                    l = MyIndexOf(strDsp3, vbCrLf, 0, num, False)
+                    j = MyIndexOf(strDsp2, vbCrLf, 0, num, False)
                 End If
 
                 '終了位置
                 If spl2(5) = "1" Then
                     ' End mode "1" ends just after the end key, which is included. The search
                     ' starts at i or k, right after the start key, not at the stepped-back start.
-                    lEnd = MyIndexOf(strWdt2, spl2(6), i, 1, True)
-                    jEnd = MyIndexOf(str1, spl2(6), k, 1, True)
+                    lEnd = MyIndexOf(strDsp3, spl2(6), i, 1, True)
+                    jEnd = MyIndexOf(strDsp2, spl2(6), k, 1, True)
                 ElseIf spl2(5) = "2" Then
                     ' End mode "2" stops before the end key, which is excluded.
-                    lEnd = MyIndexOf(strWdt2, spl2(6), i, 1, True)
-                    jEnd = MyIndexOf(str1, spl2(6), k, 1, True)
-                    If lEnd > 0 And lEnd < strWdt2.Length Then
+                    lEnd = MyIndexOf(strDsp3, spl2(6), i, 1, True)
+                    jEnd = MyIndexOf(strDsp2, spl2(6), k, 1, True)
+                    If lEnd > 0 And lEnd < strDsp3.Length Then
                         lEnd = lEnd - spl2(6).Length
                     End If
-                    If jEnd > 0 And jEnd < str1.Length Then
+                    If jEnd > 0 And jEnd < strDsp2.Length Then
                         jEnd = jEnd - spl2(6).Length
                     End If
                 Else
@@ -991,21 +989,21 @@ Public Class frmMain
                     If num <= 0 Then
                         num = 99999999
                     End If
-                    lEnd = MyIndexOf(strWdt2, vbCrLf, 0, num, True)
-                    jEnd = MyIndexOf(str1, vbCrLf, 0, num, True)
+                    lEnd = MyIndexOf(strDsp3, vbCrLf, 0, num, True)
+                    jEnd = MyIndexOf(strDsp2, vbCrLf, 0, num, True)
                 End If
                 ' A start at or past the end gives an empty range rather than an error.
                 If (lEnd - l) > 0 Then
-                    strBot2 = strWdt2.Substring(l, lEnd - l)
+                    strBod3 = strDsp3.Substring(l, lEnd - l)
                 End If
                 If (jEnd - j) > 0 Then
-                    strEot2 = str1.Substring(j, jEnd - j)
+                    strBod2 = strDsp2.Substring(j, jEnd - j)
                 End If
             End If
 
             ' Title first, then range. Either part is "" when its field is off.
-            strDt3 = strTto2 + strBot2
-            strDt2 = strTto3 + strEot2
+            strDt3 = strTtl3 + strBod3
+            strDt2 = strTtl2 + strBod2
         End If
     End Sub
 
