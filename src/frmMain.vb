@@ -500,11 +500,11 @@ Public Class frmMain
         cMethodName = stk.GetFrame(0).GetMethod.Name
         Dim dttm As DateTime
         Dim dat3() As Byte
-        Dim ary As String
-        Dim bDir As String
-        Dim aDir As String
-        Dim path1 As String
+        Dim str3 As String
+        Dim dir2 As String
+        Dim dir1 As String
         Dim path2 As String
+        Dim path1 As String
         Dim cnt As Integer
 
         Try
@@ -529,16 +529,16 @@ Public Class frmMain
                 stsProgress.Value = cnt * 100 / dgvList.Rows.Count
                 '----------------------------------
                 'ファイルID設定
-                path1 = HttpToLocalPath(dgvList.Rows(cnt).Cells("clmUrl").Value, DatPath2)
-                bDir = Path.GetDirectoryName(path1)
-                If (bDir <> "") And Not System.IO.Directory.Exists(bDir) Then
-                    Directory.CreateDirectory(bDir)
+                path2 = HttpToLocalPath(dgvList.Rows(cnt).Cells("clmUrl").Value, DatPath2)
+                dir2 = Path.GetDirectoryName(path2)
+                If (dir2 <> "") And Not System.IO.Directory.Exists(dir2) Then
+                    Directory.CreateDirectory(dir2)
                 End If
 
-                path2 = HttpToLocalPath(dgvList.Rows(cnt).Cells("clmUrl").Value, DatPath1)
-                aDir = Path.GetDirectoryName(path2)
-                If (aDir <> "") And Not System.IO.Directory.Exists(aDir) Then
-                    Directory.CreateDirectory(aDir)
+                path1 = HttpToLocalPath(dgvList.Rows(cnt).Cells("clmUrl").Value, DatPath1)
+                dir1 = Path.GetDirectoryName(path1)
+                If (dir1 <> "") And Not System.IO.Directory.Exists(dir1) Then
+                    Directory.CreateDirectory(dir1)
                 End If
 
                 '----------------------------------
@@ -550,8 +550,8 @@ Public Class frmMain
                 If dat3.Length > 0 Then
                     ' The title is updated only when something was downloaded. A failed download
                     ' keeps the old title.
-                    ary = BinToText(dat3)
-                    ttl = GetTtlText(ary)
+                    str3 = BinToText(dat3)
+                    ttl = GetTtlText(str3)
                     dgvList.Rows(cnt).Cells("clmTtl").Value = ttl
                 End If
 
@@ -564,10 +564,10 @@ Public Class frmMain
                     If sts <> "DEL" Then
                         '----------------------------------
                         '差分ファイルコピー
-                        If File.Exists(path1) Then
-                            ' The copy to Dt1 has to happen before path1 is overwritten below, or
+                        If File.Exists(path2) Then
+                            ' The copy to Dt1 has to happen before path2 is overwritten below, or
                             ' the previous version is lost.
-                            File.Copy(path1, path2, True)
+                            File.Copy(path2, path1, True)
                         End If
 
                         '----------------------------------
@@ -576,7 +576,7 @@ Public Class frmMain
                         Dim binary As BinaryWriter = Nothing
                         Try
                             ' FileMode.Create truncates any existing latest copy.
-                            writer = New FileStream(path1, FileMode.Create, FileAccess.Write)
+                            writer = New FileStream(path2, FileMode.Create, FileAccess.Write)
                             binary = New BinaryWriter(writer)
                             binary.Write(dat3)
 
@@ -600,16 +600,16 @@ Public Class frmMain
                     Else 'DEL
                         '----------------------------------
                         '差分ファイルコピー
-                        If File.Exists(path1) Then
-                            File.Copy(path1, path2, True)
+                        If File.Exists(path2) Then
+                            File.Copy(path2, path1, True)
                         End If
 
                         '----------------------------------
                         '-取得ファイル削除
-                        If File.Exists(path1) Then
+                        If File.Exists(path2) Then
                             ' After DEL there is no latest copy and its date is blank. If the page
                             ' comes back, the next comparison therefore reports ADD.
-                            File.Delete(path1)
+                            File.Delete(path2)
                         End If
 
                         dgvList.Rows(cnt).Cells("clmDt1").Value = dgvList.Rows(cnt).Cells("clmDt2").Value
@@ -1268,7 +1268,7 @@ Public Class frmMain
         cMethodName = stk.GetFrame(0).GetMethod.Name
         Dim i, j, m, n, cnt, num As Integer
         Dim path1, path2 As String
-        Dim str3, str2, str1 As String
+        Dim str3, str1, str2 As String
         Dim dif(,) As String
         Dim wdif(,) As String
         Dim sarr() As Integer
@@ -1303,17 +1303,16 @@ Public Class frmMain
                 '保存データ取得
                 path1 = HttpToLocalPath(dgvList.Rows(cnt).Cells("clmUrl").Value, DatPath1)
                 path2 = HttpToLocalPath(dgvList.Rows(cnt).Cells("clmUrl").Value, DatPath2)
-                ' str2 is the previous copy (Dt1) and str1 the latest (Dt2).
-                str2 = TextRead(path1)
-                str1 = TextRead(path2)
+                str1 = TextRead(path1)
+                str2 = TextRead(path2)
                 '-除外条件設定
                 chk = False
                 ' A row is skipped when its latest copy is missing or empty. This is decided
                 ' before filtering, so a row whose filtered text is empty is still written.
-                If str1 = "" Then
+                If str2 = "" Then
                     chk = True
                 End If
-                GetChkWebStr(str2, str1, dgvList.Rows(cnt).Cells("clmEnv").Value)
+                GetChkWebStr(str1, str2, dgvList.Rows(cnt).Cells("clmEnv").Value)
                 If chk = False Then
                     '----------------------------------
                     '差分抽出 - 差分検出数が変わる所までを出力
@@ -1322,7 +1321,7 @@ Public Class frmMain
                     env = True
 
                     '-小さい方から差分(要約)行数取得(最大10行)
-                    dif = objNonDiff.NonDiff(str2, str1, env, 10, 1, 1, "file0", "file1")
+                    dif = objNonDiff.NonDiff(str1, str2, env, 10, 1, 1, "file0", "file1")
                     ' Starts at 10, then tries 9 down to 1. A result is kept whenever its count
                     ' drops, and the search stops as soon as the count rises. Counts of 4, 4, 3,
                     ' 3, 5 for 10, 9, 8, 7, 6 keep the result from 8 and stop at 6.
@@ -1330,7 +1329,7 @@ Public Class frmMain
 
                     '-差分(要約)行数を減らして同一個所に至った時の行数調査(最小1行)
                     For i = 9 To 1 Step -1
-                        wdif = objNonDiff.NonDiff(str2, str1, env, i, 1, 1, "file0", "file1")
+                        wdif = objNonDiff.NonDiff(str1, str2, env, i, 1, 1, "file0", "file1")
                         n = DiffCnt(wdif)
                         If num > n Then
                             dif = wdif
@@ -1479,7 +1478,7 @@ Public Class frmMain
         cMethodName = stk.GetFrame(0).GetMethod.Name
         Dim i, j As Integer
         Dim path1, path2 As String
-        Dim str3, str2, str1 As String
+        Dim str3, str1, str2 As String
         Dim dif(,) As String
         Dim dspinf As String
         Dim dsptxt As String
@@ -1496,14 +1495,14 @@ Public Class frmMain
                 '保存データ取得
                 path1 = HttpToLocalPath(dgvList.Rows(i).Cells("clmUrl").Value, DatPath1)
                 path2 = HttpToLocalPath(dgvList.Rows(i).Cells("clmUrl").Value, DatPath2)
-                str2 = TextRead(path1)
-                str1 = TextRead(path2)
+                str1 = TextRead(path1)
+                str2 = TextRead(path2)
                 '-除外条件設定
                 chk = False
-                If str1 = "" Then
+                If str2 = "" Then
                     chk = True
                 End If
-                GetChkWebStr(str2, str1, dgvList.Rows(i).Cells("clmEnv").Value)
+                GetChkWebStr(str1, str2, dgvList.Rows(i).Cells("clmEnv").Value)
                 If chk = False Then
                     '----------------------------------
                     '差分抽出 - 差分検出数が変わる所までを出力
@@ -1514,7 +1513,7 @@ Public Class frmMain
                     env = False
 
                     '-直近から差分(要約)行数調査(最大5行)
-                    dif = objNonDiff.NonDiff(str2, str1, env, 5, 1, 1, "file0", "file1")
+                    dif = objNonDiff.NonDiff(str1, str2, env, 5, 1, 1, "file0", "file1")
                     '-同一個所に至った時の(要約)差分出力
                     For j = 1 To UBound(dif, 2)
                         If dif(4, j) <> "" Then
