@@ -740,7 +740,6 @@ Public Class frmMain
 
         Dim dat3() As Byte
         Dim sts As String
-        Dim path As String
         Dim cnt As Integer
 
         Try
@@ -751,10 +750,6 @@ Public Class frmMain
             stsProgress.Value = 0
             For cnt = 0 To dgvList.Rows.Count - 1
                 stsProgress.Value = cnt * 100 / dgvList.Rows.Count
-
-                '----------------------------------
-                'ファイルID設定
-                path = HttpToLocalPath(dgvList.Rows(cnt).Cells("clmUrl").Value, DatPath2)
 
                 '----------------------------------
                 'WEBデータ取得
@@ -1649,9 +1644,7 @@ Public Class frmMain
     Public Function TextRead(fpath As String) As String
         ' A missing file reads as "". Read errors are passed on to the caller.
         If Not File.Exists(fpath) Then
-            Dim ret As String = ""
-
-            Return ret
+            Return ""
         End If
 
         Dim reader As System.IO.Stream = Nothing
@@ -1663,9 +1656,7 @@ Public Class frmMain
             binary = New BinaryReader(reader)
             bytCode = binary.ReadBytes(reader.Length)
 
-            Dim ret As String = BinToText(bytCode)
-
-            Return ret
+            Return BinToText(bytCode)
 
         Catch ex As Exception
             Throw ex

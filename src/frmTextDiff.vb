@@ -59,7 +59,6 @@ Public Class frmTextDiff
         Try
             Dim dfList As String(,)
             Dim chk_envList As String()
-            Dim obtetecPath As String
 
             ' The timer is switched off first so the loading runs only once.
             tmrInit.Enabled = False
@@ -74,7 +73,6 @@ Public Class frmTextDiff
             Dim binOLD() As Byte
             Dim binNEW() As Byte
 
-            obtetecPath = System.AppDomain.CurrentDomain.BaseDirectory
             ' If a path is set but the file does not exist, beforeText stays "". The URL is
             ' fetched only when pathOLD is Nothing or "".
             If pathOLD IsNot Nothing AndAlso pathOLD <> "" Then
@@ -236,11 +234,9 @@ Public Class frmTextDiff
     Public Function DiffCnt(ByVal diff As String(,)) As Integer
         Dim ret As Integer = 0
         Dim i As Integer
-        Dim cHg As String
 
         For i = 1 To UBound(diff, 2)
-            cHg = diff(0, i)
-            If cHg <> "" Then
+            If diff(0, i) <> "" Then
                 ret = ret + 1
 
             End If

@@ -65,7 +65,6 @@ Public Class frmTextDsp
         End With
 
         Try
-            Dim BasePath As String
             Dim BinDat() As Byte
             Dim DspTextAll As String
             Dim DspTextAry() As String
@@ -88,7 +87,6 @@ Public Class frmTextDsp
 
                 DspTextAll = ""
                 sBinToText = ""
-                BasePath = AppDomain.CurrentDomain.BaseDirectory
 
                 BinDat = My.Forms.frmMain.GetWebPage(DspUrl)
 
