@@ -1978,7 +1978,7 @@ Public Class frmMain
                 bgn = lwr.IndexOf(tag, i)
                 If bgn < 0 Then Exit Do
                 i = bgn + tag.Length
-                Dim etbgn, tlbgn As String
+                Dim etbgn, tlbgn As Integer
                 Dim strBef As String = wrk.Substring(0, bgn).TrimEnd
                 etbgn = strBef.LastIndexOf("<")
                 tlbgn = wrk.IndexOf(">", i)
@@ -1987,7 +1987,7 @@ Public Class frmMain
                 ' A tag ending in "/" is self-closing and has no content, so it is skipped.
                 If (etbgn = strBef.Length - 1) AndAlso _
                         (tlbgn >= 0) Then
-                    Dim etfin As String
+                    Dim etfin As Integer
                     Dim strTag As String = wrk.Substring(0, tlbgn).TrimEnd
                     etfin = strTag.LastIndexOf("/")
                     If etfin = strTag.Length - 1 Then
@@ -2007,11 +2007,11 @@ Public Class frmMain
                             i = order
                         Else
                             i = order + tag.Length
-                            Dim tlfin As String
+                            Dim tlfin As Integer
                             Dim strEnd As String = wrk.Substring(0, order).TrimEnd
                             tlfin = strEnd.LastIndexOf("/")
                             If tlfin = strEnd.Length - 1 Then
-                                Dim etend As String
+                                Dim etend As Integer
                                 Dim strCls As String = wrk.Substring(0, tlfin).TrimEnd
                                 etend = strEnd.LastIndexOf("<")
                                 If etend = strCls.Length - 1 Then
