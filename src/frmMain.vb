@@ -723,8 +723,7 @@ Public Class frmMain
         Dim sec As Double
 
         Try
-            ' Ticks are 100 ns units, so dividing by 10,000,000 gives seconds.
-            sec = Val(clsEnv.Fields.UpdCheck_Interval) - (Now.Ticks - BefTicks) / 10000000
+            sec = clsEnv.Fields.UpdCheck_Interval - (Now.Ticks - BefTicks) / TimeSpan.TicksPerSecond
             If sec > 0 Then
                 ' Rounds up for display: 4.2 s left shows "5".
                 stsLabel1.Text = "WEBページ更新チェック中...(" & Int(sec + 0.999) & ")"
