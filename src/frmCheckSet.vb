@@ -11,17 +11,17 @@ Public Class frmCheckSet
     Public EnvOrg As String
 
 
-    Private Sub frmDifFmt_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmCheckSet_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        Dim cls1 As String
-        Dim cls2 As String
+        Dim className As String
+        Dim methodName As String
         Dim st As StackTrace = New StackTrace(False)
-        cls1 = st.GetFrame(0).GetMethod.ReflectedType.FullName
-        cls2 = st.GetFrame(0).GetMethod.Name
+        className = st.GetFrame(0).GetMethod.ReflectedType.FullName
+        methodName = st.GetFrame(0).GetMethod.Name
 
 
         Try
-            Call WriteTraceLog(cls1 & "-----START-----", Nothing)
+            Call WriteTraceLog(className & "-----START-----", Nothing)
 
             Dim ss As String()
 
@@ -139,18 +139,18 @@ Public Class frmCheckSet
             EnvOrg = GetEnvData()
 
         Catch ex As Exception
-            Call SystemError(cls1 & "." & cls2, ex)
+            Call SystemError(className & "." & methodName, ex)
         End Try
 
     End Sub
 
     Private Sub frmCheckSet_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
-        Dim cls1 As String
-        Dim cls2 As String
+        Dim className As String
+        Dim methodName As String
         Dim st As StackTrace = New StackTrace(False)
-        cls1 = st.GetFrame(0).GetMethod.ReflectedType.FullName
-        cls2 = st.GetFrame(0).GetMethod.Name
+        className = st.GetFrame(0).GetMethod.ReflectedType.FullName
+        methodName = st.GetFrame(0).GetMethod.Name
 
         Try
 
@@ -164,36 +164,36 @@ Public Class frmCheckSet
             End If
 
         Catch ex As System.Exception
-            Call SystemError(cls1 & "." & cls2, ex)
+            Call SystemError(className & "." & methodName, ex)
         End Try
     End Sub
 
 
-    Private Sub frmDifFmt_FormClosed(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
+    Private Sub frmCheckSet_FormClosed(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
 
-        Dim cls1 As String
-        Dim cls2 As String
+        Dim className As String
+        Dim methodName As String
         Dim st As StackTrace = New StackTrace(False)
-        cls1 = st.GetFrame(0).GetMethod.ReflectedType.FullName
-        cls2 = st.GetFrame(0).GetMethod.Name
+        className = st.GetFrame(0).GetMethod.ReflectedType.FullName
+        methodName = st.GetFrame(0).GetMethod.Name
 
 
         Try
             ' 処理
-            Call WriteTraceLog(cls1 & "-----E N D-----", Nothing)
+            Call WriteTraceLog(className & "-----E N D-----", Nothing)
         Catch ex As Exception
-            Call SystemError(cls1 & "." & cls2, ex)
+            Call SystemError(className & "." & methodName, ex)
         End Try
     End Sub
 
 
     Private Sub btnOK_Click(sender As System.Object, e As System.EventArgs) Handles btnOK.Click
 
-        Dim cls1 As String
-        Dim cls2 As String
+        Dim className As String
+        Dim methodName As String
         Dim st As StackTrace = New StackTrace(False)
-        cls1 = st.GetFrame(0).GetMethod.ReflectedType.FullName
-        cls2 = st.GetFrame(0).GetMethod.Name
+        className = st.GetFrame(0).GetMethod.ReflectedType.FullName
+        methodName = st.GetFrame(0).GetMethod.Name
 
 
         Try
@@ -206,17 +206,17 @@ Public Class frmCheckSet
 
             Me.Close()
         Catch ex As System.Exception
-            Call SystemError(cls1 & "." & cls2, ex)
+            Call SystemError(className & "." & methodName, ex)
         End Try
     End Sub
 
     Private Sub btnText_Click(sender As System.Object, e As System.EventArgs) Handles btnText.Click
 
-        Dim cls1 As String
-        Dim cls2 As String
+        Dim className As String
+        Dim methodName As String
         Dim st As StackTrace = New StackTrace(False)
-        cls1 = st.GetFrame(0).GetMethod.ReflectedType.FullName
-        cls2 = st.GetFrame(0).GetMethod.Name
+        className = st.GetFrame(0).GetMethod.ReflectedType.FullName
+        methodName = st.GetFrame(0).GetMethod.Name
 
         Try
 
@@ -229,11 +229,11 @@ Public Class frmCheckSet
             fm.Show()
 
         Catch ex As Exception
-            Call SystemError(cls1 & "." & cls2, ex)
+            Call SystemError(className & "." & methodName, ex)
         End Try
     End Sub
 
-    Private Function GetEnvData()
+    Private Function GetEnvData() As String
         Dim sEnvDat As String
 
         sEnvDat = ""
