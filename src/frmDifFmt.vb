@@ -2,14 +2,14 @@ Public Class frmDifFmt
 
     Private Sub frmDifFmt_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        ' Frame 0 is this handler itself, so classNme and methodName name it in the trace log and
+        ' Frame 0 is this handler itself, so className and methodName name it in the trace log and
         ' in any error message.
         Dim st As New StackTrace(False)
-        Dim classNme As String = st.GetFrame(0).GetMethod().ReflectedType.FullName
+        Dim className As String = st.GetFrame(0).GetMethod().ReflectedType.FullName
         Dim methodName As String = st.GetFrame(0).GetMethod().Name
 
         Try
-            WriteTraceLog(classNme & "-----START-----", Nothing)
+            WriteTraceLog(className & "-----START-----", Nothing)
 
             Me.Text = clsMain.ProgTitle
 
@@ -21,21 +21,21 @@ Public Class frmDifFmt
 
 
         Catch ex As Exception
-            SystemError(classNme & "." & methodName, ex)
+            SystemError(className & "." & methodName, ex)
         End Try
     End Sub
 
     Private Sub frmDifFmt_FormClosed(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
 
         Dim st As New StackTrace(False)
-        Dim classNme As String = st.GetFrame(0).GetMethod().ReflectedType.FullName
+        Dim className As String = st.GetFrame(0).GetMethod().ReflectedType.FullName
         Dim methodName As String = st.GetFrame(0).GetMethod().Name
 
         Try
-            WriteTraceLog(classNme & "-----E N D-----", Nothing)
+            WriteTraceLog(className & "-----E N D-----", Nothing)
 
         Catch ex As Exception
-            SystemError(classNme & "." & methodName, ex)
+            SystemError(className & "." & methodName, ex)
         End Try
     End Sub
 
@@ -46,7 +46,7 @@ Public Class frmDifFmt
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
 
         Dim st As New StackTrace(False)
-        Dim classNme As String = st.GetFrame(0).GetMethod().ReflectedType.FullName
+        Dim className As String = st.GetFrame(0).GetMethod().ReflectedType.FullName
         Dim methodName As String = st.GetFrame(0).GetMethod().Name
 
         Try
@@ -62,15 +62,15 @@ Public Class frmDifFmt
             clsEnv.Fields.DifFmt_Length1 = Val(txtLength1.Text)
             clsEnv.Fields.DifFmt_Length2 = Val(txtLength2.Text)
 
-            ' All five fields are assigned before Serialize so one save writes them together.
-            clsEnv.Serialize()
+            ' All five fields are assigned before serialize so one save writes them together.
+            clsEnv.serialize()
 
             MessageBox.Show("設定しました      ", clsMain.ProgTitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
 
             Me.Close()
 
         Catch ex As Exception
-            SystemError(classNme & "." & methodName, ex)
+            SystemError(className & "." & methodName, ex)
         End Try
     End Sub
 

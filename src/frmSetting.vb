@@ -11,7 +11,7 @@ Public Class frmSetting
         Try
 
             'ログ出力
-            WriteTraceLog("" & declaringType & "-----START-----", Nothing)
+            WriteTraceLog(declaringType & "-----START-----", Nothing)
 
             'タイトルを設定
             Me.Text = clsMain.ProgTitle
@@ -22,7 +22,7 @@ Public Class frmSetting
             chkErrDel.Checked = clsEnv.Fields.WebErrDel
 
         Catch ex As Exception
-            SystemError("" & declaringType & "." & methodName & "", ex)
+            SystemError(declaringType & "." & methodName, ex)
         End Try
 
     End Sub
@@ -36,10 +36,10 @@ Public Class frmSetting
         Try
 
             'ログ出力
-            WriteTraceLog("" & declaringType & "-----E N D-----", Nothing)
+            WriteTraceLog(declaringType & "-----E N D-----", Nothing)
 
         Catch ex As Exception
-            SystemError("" & declaringType & "." & methodName & "", ex)
+            SystemError(declaringType & "." & methodName, ex)
         End Try
 
     End Sub
@@ -61,7 +61,7 @@ Public Class frmSetting
             Me.Close()
 
         Catch ex As Exception
-            SystemError("" & declaringType & "." & methodName & "", ex)
+            SystemError(declaringType & "." & methodName, ex)
         End Try
 
     End Sub
