@@ -72,7 +72,7 @@ Public Class frmTextDsp
             Dim ToRowNo As Integer
             Dim sBinToText As String
             Dim EnvDatAry() As String
-            Dim sTGW As String
+            Dim sChkEnv As String
             Dim sChkWebStr As String
             Dim FindPos As Integer
             Dim NewRow As Integer
@@ -116,9 +116,9 @@ Public Class frmTextDsp
                     EnvDatAry = Split(EnvDat & vbTab & vbTab & vbTab & vbTab & vbTab & vbTab, vbTab)
                     ' Field 1 is dropped and left empty, so GetChkWebStr gets Target1, an empty
                     ' slot, then Target3 and the fields that follow.
-                    sTGW = EnvDatAry(0) & vbTab & vbTab & EnvDatAry(2) & vbTab & EnvDatAry(3) & vbTab & EnvDatAry(4) & vbTab & EnvDatAry(5) & vbTab & EnvDatAry(6)
+                    sChkEnv = EnvDatAry(0) & vbTab & vbTab & EnvDatAry(2) & vbTab & EnvDatAry(3) & vbTab & EnvDatAry(4) & vbTab & EnvDatAry(5) & vbTab & EnvDatAry(6)
                     sChkWebStr = ""
-                    My.Forms.frmMain.GetChkWebStr(sBinToText, sChkWebStr, sTGW)
+                    My.Forms.frmMain.GetChkWebStr(sBinToText, sChkWebStr, sChkEnv)
 
                     ' Highlighting runs only when Target1 is empty and Target3 is set. sBinToText
                     ' is then searched for inside the display text.
