@@ -1190,24 +1190,24 @@ Public Class frmMain
         Return tmp
     End Function
 
-    Private Function QueryToLocal(url As String) As String
-        If url IsNot Nothing AndAlso url <> "" Then
-            url = Replace(url, "?", "_")
-            url = Replace(url, ":", "_")
-            url = Replace(url, "/", "_")
-            url = Replace(url, "\", "_")
-            url = Replace(url, "&", "_")
-            url = Replace(url, "<", "_")
-            url = Replace(url, ">", "_")
-            url = Replace(url, """", "_")
-            url = Replace(url, "|", "_")
+    Private Function QueryToLocal(query As String) As String
+        If query IsNot Nothing AndAlso query <> "" Then
+            query = Replace(query, "?", "_")
+            query = Replace(query, ":", "_")
+            query = Replace(query, "/", "_")
+            query = Replace(query, "\", "_")
+            query = Replace(query, "&", "_")
+            query = Replace(query, "<", "_")
+            query = Replace(query, ">", "_")
+            query = Replace(query, """", "_")
+            query = Replace(query, "|", "_")
             ' Only the first 32 characters are kept, so queries that differ only after that point
             ' share one file.
-            If url.Length > 32 Then
-                url = url.Substring(0, 32) & "..."
+            If query.Length > 32 Then
+                query = query.Substring(0, 32) & "..."
             End If
         End If
-        Return url
+        Return query
     End Function
 
     Private Function SchemaToLocal(url As String) As String
@@ -1717,7 +1717,7 @@ Public Class frmMain
         '前処理
         Dim strTmp As String
         Dim strPre, strUns As String '空白扱いタグ'限定解除タグ
-        Dim i, b, t, c, k, p As Integer
+        Dim b, t, c, k, p As Integer
         Dim sb As System.Text.StringBuilder
 
         '-改行コード(\r\n)はそのままの方が良いかもしれない
@@ -1736,7 +1736,7 @@ Public Class frmMain
 
         '----------------------------------
         'preタグ直下の改行は表示されないみたい
-        i = 0 : b = 0
+        b = 0
         ' Source line breaks are dropped everywhere except between a pre or code tag and its
         ' closing tag. b marks the end of the last closing pre/code. Example:
         ' "a\nb<pre>c\nd</pre>e\nf" becomes "ab<pre>c\nd</pre>ef".
@@ -1755,7 +1755,6 @@ Public Class frmMain
                         strUns = sb.ToString.Substring(b).Replace(vbLf, "")
                         sb = New System.Text.StringBuilder
                         sb.Append(strPre & strUns)
-                        i = sb.Length
                     ElseIf (taglwr.IndexOf("/pre") = 0) Or (taglwr.IndexOf("/code") = 0) Then
                         b = sb.Length
                     End If
